@@ -1,0 +1,5 @@
+Namespace cntFkeyPanel86
+    Public Class cntFkeyPanel86
+        Inherits cntFkeyPanel.cntFkeyPanel
+    End Class
+End Namespace
