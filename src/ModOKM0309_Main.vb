@@ -454,16 +454,16 @@ Module ModOKM0309_Main
                 ' The company is set before every fetch because gobjSname is shared.
                 gobjSname.mintKaisya = gintIni会社
                 ' If the fetch fails, the row is still added with only CD set, so later calls hit
-                ' the cache and never retry. NAME then holds the column default.
+                ' the cache and never retry. NM then holds the column default.
                 If gobjSname.FncSyohn_Get1(0, lngCd) Then
-                    drwView.Item("NAME") = gobjSname.mstrNM
+                    drwView.Item("NM") = gobjSname.mstrNM
                     drwView.Item("FLOOR") = gobjSname.mintFLOOR
                     drwView.Item("IRISUU") = gobjSname.mintIRISUU
                 End If
             End With
             gdtbSyohn_Sub.Rows.Add(drwView)
         End If
-        gFnc商品情報取得 = drwView.Item("NAME")
+        gFnc商品情報取得 = drwView.Item("NM")
     End Function
     ''' <summary>
     ''' 顧客名称取得
