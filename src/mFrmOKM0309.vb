@@ -294,6 +294,8 @@ Public Class mFrmOKM0309
 
             '初期処理
             .ShowDialog()                                       'Show
+            ' Mono refuses to close a disabled form, so the host is enabled before it closes.
+            Me.Enabled = True
             Me.Close()                                          'Close
             '+++++++++++++++++++++++++++++++++++++++++++++++++
         End With
