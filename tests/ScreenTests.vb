@@ -36,7 +36,7 @@ Public Class ScreenTests
     End Sub
 
     <Fact>
-    Public Sub F3_resets_the_boxes_and_clears_the_error()
+    Public Sub F3_resets_the_boxes_and_clears_the_error_then_empty_boxes_stop_F5()
         ResetData()
         RunProgram(Sub(host)
                        With gFrmプリント範囲
@@ -46,6 +46,10 @@ Public Class ScreenTests
                            Assert.Equal("", .txt店舗From.Text)
                            Assert.Equal("", .txt年月From.Text)
                            Assert.False(.mblnERR_On)
+                           ' Empty boxes fail their checks, so F5 answers message 17 and fetches nothing.
+                           PressKey(gFrmプリント範囲, Keys.F5)
+                           Assert.True(.mblnERR_On)
+                           Assert.Equal("入力内容にエラーがあります。", .CntFP.mcntFPstrMsg)
                        End With
                    End Sub)
     End Sub
