@@ -3,12 +3,7 @@
 # The runner is copied beside the tests so that the program finds INI/初期設定.xml beside "its exe".
 set -eo pipefail
 cd "$(dirname "$0")/.."
-bash setup-db.sh
-if [ -z "${DISPLAY:-}" ]; then
-  export DISPLAY=:99
-  pgrep -f "Xvfb :99" >/dev/null || { Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &
-    for i in $(seq 20); do [ -e /tmp/.X11-unix/X99 ] && break; sleep 0.5; done; }
-fi
+source setup.sh
 dotnet build tests/OKM0309.Tests.vbproj -nologo -v q -clp:ErrorsOnly
 out=tests/bin/Debug/net48
 cp "${NUGET_PACKAGES:-$HOME/.nuget/packages}"/xunit.runner.console/2.9.3/tools/net48/* "$out/"
