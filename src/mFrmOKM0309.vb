@@ -856,8 +856,8 @@ Public Class mFrmOKM0309
         End If
 
         ' fncSQL_Read_Exec leaves the reader open, so it is closed here after the single row is
-        ' read.
-        drdMate.Close()                             'データリーダークローズ
+        ' read. A query that failed before any reader was made leaves drdMate Nothing.
+        If drdMate IsNot Nothing Then drdMate.Close() 'データリーダークローズ
 
     End Sub
 
@@ -909,7 +909,7 @@ Public Class mFrmOKM0309
         End Try
 
         ' The reader is closed here if Load left it open, and also after an error.
-        If drdMate.IsClosed = False Then
+        If drdMate IsNot Nothing AndAlso drdMate.IsClosed = False Then
             drdMate.Close()             'データリーダークローズ
         End If
 
