@@ -971,7 +971,7 @@ Public Class mFrmOKM0309
         Dim dataRowView As DataRowView
         With gFrmプリント範囲
             ' Slot 1 steps from 1 to 4 through the fetch. Slot 0 returns to 0 when the fetch
-            ' completes, and slot 1 is reset only when no rows are found.
+            ' completes or its read fails, and slot 1 is reset only when no rows are found.
             .CntFP.mcntFPintPbar(0) = 5
             .CntFP.mcntFPintPbar(1) = 1
             .CntFP.cntsubFP_Disp(6)
@@ -1036,6 +1036,14 @@ Public Class mFrmOKM0309
                 blnRtn = FncJUTZM_Data_Get(dtbTable)
                 If blnRtn = True Then
                     blnRtn = FncdtbTable_To_dtbMain(1, dtbTable)
+                Else
+                    ' The read failed and its error is in the log: the progress and the message
+                    ' are cleared and the user is told.
+                    .CntFP.mcntFPintPbar(0) = 0
+                    .CntFP.cntsubFP_Disp(6)
+                    .CntFP.mcntFPstrMsg = ""
+                    .CntFP.cntsubFP_Disp(5)
+                    MsgBox("データを読み込めませんでした。")
                 End If
             End If
             '***** ソート
