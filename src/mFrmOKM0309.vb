@@ -455,13 +455,12 @@ Public Class mFrmOKM0309
     Private Sub subXml_to_項目Data()
 
 
-        gudt項目Data(0).mintHome = 14        'ホームポジション
-
         Dim strData() As String                 'XMLデータ
 
         '**** #? 各項目定義変換処理
         strData = Split(mXml画面定義.Xmlタイトル, ",")
         Call sub各項目定義変換処理(strData, 0)
+        gudt項目Data(0).mintHome = 14        'ホームポジション
         strData = Split(mXml画面定義.Xml店舗, ",")
         Call sub各項目定義変換処理(strData, 1)
         strData = Split(mXml画面定義.Xml年月, ",")
