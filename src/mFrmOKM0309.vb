@@ -1243,6 +1243,7 @@ Public Class mFrmOKM0309
     Public Sub gFrmプリント範囲_ShownGo()
         Dim intSysDate As Integer
         Dim strSysBiko As String = ""
+        Dim int担当者Flag As Integer = gudt項目Data(11).mintFlag
 
         With gFrmプリント範囲
             'システム日付
@@ -1250,7 +1251,7 @@ Public Class mFrmOKM0309
             '担当者名表示
             .gudt項目Data(11).mintFlag = 1
             .CntHP.mcntHP_NAME(9) = .fncTanto_Nm_Get(glngIni担当者)
-            .gudt項目Data(11).mintFlag = gudt項目Data(11).mintFlag
+            .gudt項目Data(11).mintFlag = int担当者Flag
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
             .CntHP.mcntHP_Disp()
             ' These are the limits for the year box. The default year placed in item 14 from the
