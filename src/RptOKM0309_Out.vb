@@ -13,7 +13,7 @@ Public Class RptOKM0309_Out
     ''' The row count is read once, when the report object is created, so gdtbMain must already hold
     ''' every row by then; rows added later are never printed.
     ''' </summary>
-    Private mintDitailMax As Integer = gdtbMain.Rows.Count
+    Private mintDetailMax As Integer = gdtbMain.Rows.Count
 
     Private WithEvents ReportHeader As DataDynamics.ActiveReports.ReportHeader = Nothing
     Public WithEvents PageHeader As DataDynamics.ActiveReports.PageHeader = Nothing
@@ -100,10 +100,10 @@ Public Class RptOKM0309_Out
         lblDATE.Text = Format(Now(), "yyyy/MM/dd")
         With gFrmプリント範囲
             ' Turns the month text "YYYY/MM" into "YYYY 年 MM 月度".
-            lblHDATE.Text = Replace((DirectCast(.txt年月From, System.Windows.Forms.TextBox).Text), "/", " 年 ") & " 月度"
+            lblHDATE.Text = Replace(.txt年月From.Text, "/", " 年 ") & " 月度"
             ' The store code text is converted with CInt, so leading zeros are dropped ("0012"
             ' prints as "12"), and text that is not a number raises an exception.
-            lblTENPO.Text = " " & Format(CInt(DirectCast(.txt店舗From, System.Windows.Forms.TextBox).Text), "#0") & " " & .lbl店舗NmFrom.Text
+            lblTENPO.Text = " " & Format(CInt(.txt店舗From.Text), "#0") & " " & .lbl店舗NmFrom.Text
         End With
 
 
@@ -118,11 +118,9 @@ Public Class RptOKM0309_Out
     '■Return 　 : なし
     '============================================================================================
     Private Sub RptOKM0309_Out_FetchData(ByVal sender As Object, ByVal eArgs As DataDynamics.ActiveReports.ActiveReport.FetchEventArgs) Handles Me.FetchData
-        Dim objLBData(1) As Object
-
         ' FetchData is called repeatedly until EOF is set. With an empty table the first call ends
         ' the report, so no detail rows are printed.
-        If mintI > mintDitailMax - 1 Then
+        If mintI > mintDetailMax - 1 Then
             eArgs.EOF = True            '取得した行が終わりで終了
             Exit Sub
         End If
@@ -183,7 +181,7 @@ Public Class RptOKM0309_Out
         Dim intCnt As Integer
 
         ' Header captions are always taken from entry 1.
-        intCnt = 1
+        intCnt = C_ヘッダー1
 
         lblH01.Text = gudt帳票ヘッダー項目Data(intCnt).mstrHeaderNm1
         lblH02.Text = gudt帳票ヘッダー項目Data(intCnt).mstrHeaderNm2
