@@ -15,7 +15,7 @@ Public Class mFrmRptPrint
     ''' Runs once per load, and gintPrintType chooses the mode: 1 is preview, 2 is direct print, 3
     ''' is PDF. Any other value does nothing and leaves this form open with an empty viewer.
     ''' </summary>
-    Private Sub mFrmRptPrint_get_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+    Private Sub mFrmRptPrint_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Dim objRptInfo As RptOKM0309_Out
         Dim strNm As String
         Dim blnFlag As Boolean
@@ -175,7 +175,7 @@ Public Class mFrmRptPrint
     ''' 印刷ボタン処理
     ''' </summary>
     ''' <remarks></remarks>
-    Private Sub virPrtViewer_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) Handles Viewer1.ToolClick
+    Private Sub Viewer1_ToolClick(ByVal sender As Object, ByVal e As DataDynamics.ActiveReports.Toolbar.ToolClickEventArgs) Handles Viewer1.ToolClick
         Select Case e.Tool.Id
             Case 333                  '印刷
                 subPRINT_Go()
