@@ -141,7 +141,7 @@ Public Class mFrmRptPrint
                 .ToolTip = "印刷"
                 .ImageIndex = 1
                 .ButtonStyle = ButtonStyle.TextAndIcon
-                ' Ids 333 and 444 must match the cases in virPrtViewer_ToolClick.
+                ' Ids 333 and 444 must match the cases in Viewer1_ToolClick.
                 .Id = 333
             End With
             ' Position 20 counts tools after the two removals above.
