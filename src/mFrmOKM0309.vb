@@ -253,12 +253,12 @@ Public Class mFrmOKM0309
                 .Fkey(intI) = .CntFP.mcntFPintF_FUNC(intI)
             Next
             'フォームファンクションキーセット
-            .Fkey(1) = True                '終了
-            .Fkey(3) = True                '中止
-            .Fkey(5) = True                '表示
-            .Fkey(6) = True                '即印字
-            .Fkey(7) = True                'PDF
-            .Fkey(8) = True                'CSV
+            .Fkey(C_F終了) = True                '終了
+            .Fkey(C_F中止) = True                '中止
+            .Fkey(C_F印刷) = True                '表示
+            .Fkey(C_F即印刷) = True                '即印字
+            .Fkey(C_FＰＤＦ) = True                'PDF
+            .Fkey(C_FＣＳＶ) = True                'CSV
             .Fkey(9) = False               '再表示
             .Fkey(12) = False               '戻る
             .subFkey_Function()
@@ -1727,12 +1727,12 @@ Public Class mFrmOKM0309
         End With
 
         Select Case e
-            Case 1 '***** 終了
+            Case C_F終了 '***** 終了
                 ' Closing the range form ends ShowDialog in the Shown handler, and Me.Close ends
                 ' the program.
                 objFrmRange.Close()                                                                 'プリント範囲クローズ
                 Me.Close()                                                                              '終了
-            Case 5 '***** プレビュー  Enter 0:発生(e 5)　 F5 1:発生(e 5)　
+            Case C_F印刷 '***** プレビュー  Enter 0:発生(e 5)　 F5 1:発生(e 5)　
                 If fnc実行条件チェック() = True Then                                            '実行条件チェック
                     If Fncデーター取得() = True Then                                    'データ取得処理 戻り値： FALSE時データカウント 0件 TRUE:取得データ有り
                         ' gintPrintType is set before ShowDialog and differs per key: 1 for F5, 2
@@ -1743,7 +1743,7 @@ Public Class mFrmOKM0309
                     End If
 
                 End If
-            Case 6 '***** 即時印字
+            Case C_F即印刷 '***** 即時印字
                 If fnc実行条件チェック() = True Then                                            '実行条件チェック
                     If Fncデーター取得() = True Then                                    'データ取得処理 戻り値： FALSE時データカウント 0件 TRUE:取得データ有り
                         SubMSG_Display_1(24, 24)
@@ -1753,7 +1753,7 @@ Public Class mFrmOKM0309
                         SubMSG_Display_1(25, 25)
                     End If
                 End If
-            Case 7 '***** ＰＤＦ   F7 1:発生(e 7)　
+            Case C_FＰＤＦ '***** ＰＤＦ   F7 1:発生(e 7)　
                 If fnc実行条件チェック() = True Then                                            '実行条件チェック
                     If Fncデーター取得() = True Then                                    'データ取得 戻り値： FALSE時データカウント 0件 TRUE:取得データ有り
                         ' The file dialog runs after the fetch, and printing goes ahead only when
@@ -1774,7 +1774,7 @@ Public Class mFrmOKM0309
                         objFrmRange.CntFP.cntsubFP_Disp(5)
                     End If
                 End If
-            Case 8 '***** CSV書出し F8 1:発生(e 8)　
+            Case C_FＣＳＶ '***** CSV書出し F8 1:発生(e 8)　
                 If fnc実行条件チェック() = True Then                                            '実行条件チェック
                     If Fncデーター取得() = True Then                                    'データ取得 戻り値： FALSE時データカウント 0件 TRUE:取得データ有り
                         Call subＣＳＶ書出処理()
