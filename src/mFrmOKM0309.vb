@@ -276,13 +276,13 @@ Public Class mFrmOKM0309
             .mblnChk_Cancel = False                         'チェックバックキャンセルフラグ
 
             ' Groups 1 and 3 start with their first option checked.
-            .gudtラジオボックス項目Data(1).mblnchkNm1_Chk = True       'チェックマーク
-            .gudtラジオボックス項目Data(3).mblnchkNm1_Chk = True       'チェックマーク
+            .gudtラジオボックス項目Data(C_ラジオ1).mblnchkNm1_Chk = True       'チェックマーク
+            .gudtラジオボックス項目Data(C_ラジオ3).mblnchkNm1_Chk = True       'チェックマーク
 
             '***** #? [項目番号] ---> gFrmプリント範囲.gudt項目Data(intI).mlngInitFrom [区間入力１] その他の初期表示値 
             '***** #? [項目番号] ---> gFrmプリント範囲.gudt項目Data(intI).mlngInitTo [区間入力２] その他の初期表示値 
 
-            .gudt項目Data(14).mlngInitFrom = CInt(Format(Now, "yyyy"))
+            .gudt項目Data(C_レポート).mlngInitFrom = CInt(Format(Now, "yyyy"))
 
 
             '*****　BaseForm Show 現在の日付
@@ -462,95 +462,95 @@ Public Class mFrmOKM0309
         Call sub各項目定義変換処理(strData, 0)
         gudt項目Data(0).mintHome = 14        'ホームポジション
         strData = Split(mXml画面定義.Xml店舗, ",")
-        Call sub各項目定義変換処理(strData, 1)
+        Call sub各項目定義変換処理(strData, C_店舗)
         strData = Split(mXml画面定義.Xml年月, ",")
-        Call sub各項目定義変換処理(strData, 2)
+        Call sub各項目定義変換処理(strData, C_年月)
         strData = Split(mXml画面定義.Xml日付, ",")
-        Call sub各項目定義変換処理(strData, 3)
+        Call sub各項目定義変換処理(strData, C_日付)
         strData = Split(mXml画面定義.Xml大分類, ",")
-        Call sub各項目定義変換処理(strData, 4)
+        Call sub各項目定義変換処理(strData, C_大分)
         strData = Split(mXml画面定義.Xml分類, ",")
-        Call sub各項目定義変換処理(strData, 5)
+        Call sub各項目定義変換処理(strData, C_分類)
         strData = Split(mXml画面定義.Xml部門, ",")
-        Call sub各項目定義変換処理(strData, 6)
+        Call sub各項目定義変換処理(strData, C_部門)
         strData = Split(mXml画面定義.Xml仕入先, ",")
-        Call sub各項目定義変換処理(strData, 7)
+        Call sub各項目定義変換処理(strData, C_仕入先)
         strData = Split(mXml画面定義.Xmlメーカー, ",")
-        Call sub各項目定義変換処理(strData, 8)
+        Call sub各項目定義変換処理(strData, C_メーカー)
         strData = Split(mXml画面定義.Xml商品, ",")
-        Call sub各項目定義変換処理(strData, 9)
+        Call sub各項目定義変換処理(strData, C_商品)
         strData = Split(mXml画面定義.Xml得意先, ",")
-        Call sub各項目定義変換処理(strData, 10)
+        Call sub各項目定義変換処理(strData, C_得意先)
         strData = Split(mXml画面定義.Xml担当者, ",")
-        Call sub各項目定義変換処理(strData, 11)
+        Call sub各項目定義変換処理(strData, C_担当者)
         strData = Split(mXml画面定義.Xmlクラス, ",")
-        Call sub各項目定義変換処理(strData, 12)
+        Call sub各項目定義変換処理(strData, C_クラス)
         strData = Split(mXml画面定義.Xml委託, ",")
-        Call sub各項目定義変換処理(strData, 13)
+        Call sub各項目定義変換処理(strData, C_委託)
         strData = Split(mXml画面定義.Xmlレポート, ",")
-        Call sub各項目定義変換処理(strData, 14)
+        Call sub各項目定義変換処理(strData, C_レポート)
         strData = Split(mXml画面定義.Xmlレジ, ",")
-        Call sub各項目定義変換処理(strData, 15)
+        Call sub各項目定義変換処理(strData, C_レジ)
         strData = Split(mXml画面定義.Xml品番, ",")
-        Call sub各項目定義変換処理(strData, 16)
+        Call sub各項目定義変換処理(strData, C_品番)
 
         strData = Split(mXml画面定義.Xmlカラー, ",")
-        Call sub各項目定義変換処理(strData, 17)
+        Call sub各項目定義変換処理(strData, C_カラー)
 
         strData = Split(mXml画面定義.Xmlサイズ, ",")
-        Call sub各項目定義変換処理(strData, 18)
+        Call sub各項目定義変換処理(strData, C_サイズ)
         strData = Split(mXml画面定義.Xml季節, ",")
-        Call sub各項目定義変換処理(strData, 19)
+        Call sub各項目定義変換処理(strData, C_季節)
         '**********    3項目
         strData = Split(mXml画面定義.Xml年月日, ",")
-        Call sub各項目定義変換処理(strData, 20)
+        Call sub各項目定義変換処理(strData, C_年月日)
         strData = Split(mXml画面定義.Xml年月日２, ",")
-        Call sub各項目定義変換処理(strData, 21)
+        Call sub各項目定義変換処理(strData, C_年月日２)
         strData = Split(mXml画面定義.Xml年月日３, ",")
-        Call sub各項目定義変換処理(strData, 22)
+        Call sub各項目定義変換処理(strData, C_年月日３)
         strData = Split(mXml画面定義.Xml年月日４, ",")
-        Call sub各項目定義変換処理(strData, 23)
+        Call sub各項目定義変換処理(strData, C_年月日４)
         strData = Split(mXml画面定義.Xml年月日５, ",")
-        Call sub各項目定義変換処理(strData, 24)
+        Call sub各項目定義変換処理(strData, C_年月日５)
 
         strData = Split(mXml画面定義.Xmlカラー名称, ",")
-        Call sub各項目定義変換処理(strData, 25)
+        Call sub各項目定義変換処理(strData, C_カラー名称)
         strData = Split(mXml画面定義.Xmlサイズ名称, ",")
-        Call sub各項目定義変換処理(strData, 26)
+        Call sub各項目定義変換処理(strData, C_サイズ名称)
 
         ' A VB string compared with = Nothing is also True when empty, so an unset or empty
         ' definition leaves item 27 or 28 as it was.
         If mXml画面定義.Xml店舗１ = Nothing Then
         Else
             strData = Split(mXml画面定義.Xml店舗１, ",")
-            Call sub各項目定義変換処理(strData, 27)
+            Call sub各項目定義変換処理(strData, C_店舗１)
         End If
         If mXml画面定義.Xmlテンダー = Nothing Then
         Else
             strData = Split(mXml画面定義.Xmlテンダー, ",")
-            Call sub各項目定義変換処理(strData, 28)
+            Call sub各項目定義変換処理(strData, c_テンダー)
         End If
         '**** #? チェックボックス定義変換処理
         strData = Split(mXml画面定義.Xmlチェック1, ",")
-        Call subチェックボックス定義変換処理(strData, 1)
+        Call subチェックボックス定義変換処理(strData, C_チェック1)
         strData = Split(mXml画面定義.Xmlチェック2, ",")
-        Call subチェックボックス定義変換処理(strData, 2)
+        Call subチェックボックス定義変換処理(strData, C_チェック2)
         strData = Split(mXml画面定義.Xmlラジオ1, ",")
-        Call subラジオボックス定義変換処理(strData, 1)
+        Call subラジオボックス定義変換処理(strData, C_ラジオ1)
         strData = Split(mXml画面定義.Xmlラジオ2, ",")
-        Call subラジオボックス定義変換処理(strData, 2)
+        Call subラジオボックス定義変換処理(strData, C_ラジオ2)
         strData = Split(mXml画面定義.Xmlラジオ3, ",")
-        Call subラジオボックス定義変換処理(strData, 3)
+        Call subラジオボックス定義変換処理(strData, C_ラジオ3)
 
         '*****　帳票ヘッダー項目
         strData = Split(mXml画面定義.Xml帳票ヘッダーA, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 1)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー1)
         strData = Split(mXml画面定義.Xml帳票ヘッダーB, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 2)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー2)
         strData = Split(mXml画面定義.Xml帳票ヘッダーC, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 3)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー3)
         strData = Split(mXml画面定義.Xml帳票ヘッダーD, ",")
-        Call sub帳票ヘッダー項目定義変換処理(strData, 4)
+        Call sub帳票ヘッダー項目定義変換処理(strData, C_ヘッダー4)
 
         gstrPrinterNm = mXml画面定義.Xmlプリンター
 
@@ -692,7 +692,7 @@ Public Class mFrmOKM0309
             ' hold letters there, which would not convert to Long. All other items are converted
             ' into mlngInitFrom and mlngInitTo.
             Select Case intI
-                Case 10, 16, 25, 26
+                Case C_得意先, C_品番, C_カラー名称, C_サイズ名称
                     .mstrInitFrom = strData(13)
                     .mstrInitTo = strData(14).Trim
                 Case Else
@@ -1118,7 +1118,7 @@ Public Class mFrmOKM0309
         gblnChk2_Flag8 = False
 
         With gFrmプリント範囲
-            If .gudtラジオボックス項目Data(1).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ1).mintFlag = 1 Then
                 ' The first checked option wins; 0 means none is checked.
                 If .rbn1_1.Checked = True Then
                     gintRbn1_Type = 1
@@ -1139,7 +1139,7 @@ Public Class mFrmOKM0309
                 End If
             End If
 
-            If .gudtラジオボックス項目Data(2).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ2).mintFlag = 1 Then
                 If .rbn2_1.Checked = True Then
                     gintRbn2_Type = 1
                 ElseIf .rbn2_2.Checked = True Then
@@ -1159,7 +1159,7 @@ Public Class mFrmOKM0309
                 End If
             End If
 
-            If .gudtラジオボックス項目Data(3).mintFlag = 1 Then
+            If .gudtラジオボックス項目Data(C_ラジオ3).mintFlag = 1 Then
                 If .rbn3_1.Checked = True Then
                     gintRbn3_Type = 1
                 ElseIf .rbn3_2.Checked = True Then
@@ -1179,7 +1179,7 @@ Public Class mFrmOKM0309
                 End If
             End If
 
-            If .gudtチェックボックス項目Data(1).mintFlag = 1 Then
+            If .gudtチェックボックス項目Data(C_チェック1).mintFlag = 1 Then
                 If .chk1_1.Checked = True Then
                     gblnChk1_Flag1 = True
                 End If
@@ -1206,7 +1206,7 @@ Public Class mFrmOKM0309
                 End If
             End If
 
-            If .gudtチェックボックス項目Data(2).mintFlag = 1 Then
+            If .gudtチェックボックス項目Data(C_チェック2).mintFlag = 1 Then
                 If .chk2_1.Checked = True Then
                     gblnChk2_Flag1 = True
                 End If
@@ -1243,15 +1243,15 @@ Public Class mFrmOKM0309
     Public Sub gFrmプリント範囲_ShownGo()
         Dim intSysDate As Integer
         Dim strSysBiko As String = ""
-        Dim int担当者Flag As Integer = gudt項目Data(11).mintFlag
+        Dim int担当者Flag As Integer = gudt項目Data(C_担当者).mintFlag
 
         With gFrmプリント範囲
             'システム日付
             intSysDate = Format(Now, "yyyyMMdd")
             '担当者名表示
-            .gudt項目Data(11).mintFlag = 1
+            .gudt項目Data(C_担当者).mintFlag = 1
             .CntHP.mcntHP_NAME(9) = .fncTanto_Nm_Get(glngIni担当者)
-            .gudt項目Data(11).mintFlag = int担当者Flag
+            .gudt項目Data(C_担当者).mintFlag = int担当者Flag
             .CntHP.mcntHP_NAME(0) = gHeaderTitle
             .CntHP.mcntHP_Disp()
             ' These are the limits for the year box. The default year placed in item 14 from the
@@ -1508,7 +1508,7 @@ Public Class mFrmOKM0309
         Dim m_strDeliLM As String = ","                    '区切り文字（LICS)
         Dim m_strDeliRM As String = ""                     '区切り文字（RICS))
 
-        intI = 4
+        intI = C_ヘッダー4
         ' Header definition 4 comes from Xml帳票ヘッダーD. Piece 0 of that string is skipped, so
         ' mstrHeaderNm1 to 12 are the twelve column titles. A column added to the rows needs a
         ' matching title here and in the definition string.
