@@ -145,7 +145,6 @@ Public Class mFrmOKM0309
 
     Private Sub FrmOKM0309_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         Dim intI As Integer                                             'マスタデータ用変数
-        Dim intReturn As Integer
 
         With gFrmプリント範囲
             ' The handlers must be attached before ShowDialog below, since the range form raises
@@ -193,7 +192,6 @@ Public Class mFrmOKM0309
             .CntHP.mcntHP_NAME(5) = "端末番号:"             'フォームコントロール
             .CntHP.mcntHP_NAME(6) = Format(gintIni端末, "####0")            'フォームコントロール
             .CntHP.mcntHP_NAME(7) = "担当者:"             'フォームコントロール
-            .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")      'フォームコントロール
             .CntHP.mcntHP_NAME(8) = Format(glngIni担当者, "####0")      'フォームコントロール
             'プリンター名あり時
             If Len(mXml画面定義.Xmlプリンター.Trim) > 0 Then
@@ -565,11 +563,7 @@ Public Class mFrmOKM0309
     ''' pieces 0 and 1 convert to False and True.
     ''' </summary>
     Private Sub subチェックボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim int項目番号 As Integer
-
-        int項目番号 = intI
-
-        With gudtチェックボックス項目Data(int項目番号)
+        With gudtチェックボックス項目Data(intI)
             .mintFlag = strData(1)                  'フラグ
             .mstrGbxNm = strData(2)                 'グループボックス名称
             .mintLocationX = strData(3)             'グループボックス位置X座標
@@ -614,11 +608,7 @@ Public Class mFrmOKM0309
     End Sub
 
     Private Sub subラジオボックス定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim int項目番号 As Integer
-
-        int項目番号 = intI
-
-        With gudtラジオボックス項目Data(int項目番号)
+        With gudtラジオボックス項目Data(intI)
             .mintFlag = strData(1)                  'フラグ
             .mstrGbxNm = strData(2)                 'グループボックス名称
             .mintLocationX = strData(3)             'グループボックス位置X座標
@@ -667,10 +657,7 @@ Public Class mFrmOKM0309
     ''' conversion. Each string therefore needs at least 19 comma pieces.
     ''' </summary>
     Private Sub sub各項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim int項目番号 As Integer
-
-        int項目番号 = intI
-        With gudt項目Data(int項目番号)
+        With gudt項目Data(intI)
             .mstrName = strData(1)                  ' 固定テキスト
             .mintFlag = strData(2)                  '名称変更可  =1
             .mintKey = strData(3)
@@ -728,11 +715,7 @@ Public Class mFrmOKM0309
     End Sub
 
     Private Sub sub帳票ヘッダー項目定義変換処理(ByVal strData() As String, ByVal intI As Integer)
-        Dim int項目番号 As Integer
-
-        int項目番号 = intI
-
-        With gudt帳票ヘッダー項目Data(int項目番号)
+        With gudt帳票ヘッダー項目Data(intI)
 
             .mstrHeaderNm1 = strData(1)            '帳票ヘッダー項目名１
             .mstrHeaderNm2 = strData(2)            '帳票ヘッダー項目名２
@@ -834,7 +817,6 @@ Public Class mFrmOKM0309
     Private Sub SubSystem_MF_Get()
         Dim strSQL As String
 
-        strSQL = ""
         strSQL = " SELECT "
         strSQL = strSQL & "  NVL(SIME       ,0   ) AS SIME "
         strSQL = strSQL & " ,NVL(HAJIME     ,0   ) AS HAJIME "
@@ -1241,13 +1223,9 @@ Public Class mFrmOKM0309
     End Sub
 
     Public Sub gFrmプリント範囲_ShownGo()
-        Dim intSysDate As Integer
-        Dim strSysBiko As String = ""
         Dim int担当者Flag As Integer = gudt項目Data(C_担当者).mintFlag
 
         With gFrmプリント範囲
-            'システム日付
-            intSysDate = Format(Now, "yyyyMMdd")
             '担当者名表示
             .gudt項目Data(C_担当者).mintFlag = 1
             .CntHP.mcntHP_NAME(9) = .fncTanto_Nm_Get(glngIni担当者)
@@ -1284,13 +1262,6 @@ Public Class mFrmOKM0309
     End Sub
 
     Public Sub gFrmプリント範囲_Lost(ByVal e As Integer)
-        Dim intI As Integer
-        Dim strWk As String
-        Dim ssnDate As String
-        Dim sslDate As String
-        Dim strStrDate As String
-        Dim strLastDate As String
-
         ' FormClosed sets gFrmプリント範囲 to Nothing, so a Lost event raised after that does nothing.
         If gFrmプリント範囲 Is Nothing Then
         Else
@@ -1388,11 +1359,6 @@ Public Class mFrmOKM0309
     End Sub
 
     Public Sub gFrmプリント範囲_Got(ByVal e As Integer)
-        Dim strSQL As String
-        Dim strRec As String
-        Dim intSIMEDATE As Integer
-        Dim intHAJIMEDATE As Integer
-
         ' mintBakGot_e holds the last focus code, so repeated Got events for the same field do
         ' nothing until focus moves to another field.
         If mintBakGot_e <> e Then
@@ -1431,7 +1397,6 @@ Public Class mFrmOKM0309
         gobjCommDB.mstrCSV_Write_Filter = "CSVファイル(*.csv)|*.CSV"                                                                 '共通クラス CSVファイル書出し用フィルター INIファイルの場合
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"                                                                          '共通クラス CSVファイル書出し用フィルターCHKファイル名
         gobjCommDB.pfcCSV_Write_Main()                                                                                  '共通クラス CSVファイル書出し処理
-        Dim m_strCSV_File_Name As String = gobjCommDB.mstrCSV_Write_File_Name            '共通クラス CSVファイル書出し用ファイル名(パスは含まず)
         Select Case gobjCommDB.mintCSV_Write_Status                                       '共通クラス CSVファイル書出し用ステータス
             Case 0              '正常終了
 
@@ -1506,7 +1471,6 @@ Public Class mFrmOKM0309
         Dim intI As Integer
         Dim m_strItem As String = ""                       'アイテム文字列
         Dim m_strDeliLM As String = ","                    '区切り文字（LICS)
-        Dim m_strDeliRM As String = ""                     '区切り文字（RICS))
 
         intI = C_ヘッダー4
         ' Header definition 4 comes from Xml帳票ヘッダーD. Piece 0 of that string is skipped, so
@@ -1545,12 +1509,7 @@ Public Class mFrmOKM0309
         Dim intI As Integer
         Dim strWrite As String
         Dim dRow As DataRow                 'データ行取得用
-        Dim intItemCount As Integer = 2
-        Dim arCSVItem(intItemCount - 1) As Object
         Dim m_strDeliLM As String = ","                    '区切り文字
-        Dim m_strDeliRM As String = ""
-
-        intI = 0
 
         ' Rows are written in gdtbMain order, which the fetch sorted by customer, order and line.
         For intI = 0 To gdtbMain.Rows.Count - 1
@@ -1710,14 +1669,11 @@ Public Class mFrmOKM0309
         Dim objFrmRptPrint As mFrmRptPrint                  'フォームプリントの設定
         ' e is the function key number: 1 ends, 5 previews, 6 prints at once, 7 writes a PDF and 8
         ' writes a CSV. Any other number only clears the progress and message.
-        Dim objFrmRange As Frmプリント範囲.mFrmプリント範囲 = gFrmプリント範囲
-
-
         Dim intFC As Integer
 
         objFrmRptPrint = New mFrmRptPrint                                                                   'フォームプリント
 
-        With objFrmRange
+        With gFrmプリント範囲
             .CntFP.mcntFPintPbar(0) = 0
             .CntFP.mcntFPintPbar(1) = 0
             .CntFP.cntsubFP_Disp(6)
@@ -1730,7 +1686,7 @@ Public Class mFrmOKM0309
             Case C_F終了 '***** 終了
                 ' Closing the range form ends ShowDialog in the Shown handler, and Me.Close ends
                 ' the program.
-                objFrmRange.Close()                                                                 'プリント範囲クローズ
+                gFrmプリント範囲.Close()                                                                 'プリント範囲クローズ
                 Me.Close()                                                                              '終了
             Case C_F印刷 '***** プレビュー  Enter 0:発生(e 5)　 F5 1:発生(e 5)　
                 If fnc実行条件チェック() = True Then                                            '実行条件チェック
@@ -1771,7 +1727,7 @@ Public Class mFrmOKM0309
                         With gobjCommDB
                             gFrmプリント範囲.CntFP.mcntFPstrMsg = ""       'メッセージファンクションキー表示
                         End With
-                        objFrmRange.CntFP.cntsubFP_Disp(5)
+                        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                     End If
                 End If
             Case C_FＣＳＶ '***** CSV書出し F8 1:発生(e 8)　
@@ -1779,13 +1735,11 @@ Public Class mFrmOKM0309
                     If Fncデーター取得() = True Then                                    'データ取得 戻り値： FALSE時データカウント 0件 TRUE:取得データ有り
                         Call subＣＳＶ書出処理()
                     Else
-                        objFrmRange.CntFP.mcntFPstrMsg = ""       'メッセージファンクションキー表示
-                        objFrmRange.CntFP.cntsubFP_Disp(5)
+                        gFrmプリント範囲.CntFP.mcntFPstrMsg = ""       'メッセージファンクションキー表示
+                        gFrmプリント範囲.CntFP.cntsubFP_Disp(5)
                     End If
                 End If
         End Select
-        objFrmRange = Nothing
-        e = 0
     End Sub
 
     Private Function fnc実行条件チェック() As Boolean
@@ -1819,7 +1773,6 @@ Public Class mFrmOKM0309
         gobjCommDB.mstrCSV_Write_Filter = "PDFファイル(*.pdf)|*.PDF"                                                                        '共通クラス CSVファイル書出し用フィルター INIファイルの場合
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"                                                                             '共通クラス CSVファイル書出し用フィルターCHKファイル名
         gobjCommDB.pfcCSV_Write_Main()                                                                                  '共通クラス CSVファイル書出し処理
-        Dim m_strCSV_File_Name As String = gobjCommDB.mstrCSV_Write_File_Name            '共通クラス CSVファイル書出し用ファイル名(パスは含まず)
         Select Case gobjCommDB.mintCSV_Write_Status                                       '共通クラス CSVファイル書出し用ステータス
             Case 0              '正常終了
                 With gobjCommDB
