@@ -761,7 +761,7 @@ Public Class mFrmOKM0309
         dtbTable.Clear()
         strSQL = ""
         strSQL = strSQL & " SELECT " & vbCrLf
-        ' Every column goes through NVL, so no value arrives as DBNull. Suburtzm_Syori converts
+        ' Every column goes through NVL, so no value arrives as DBNull. SubJUTZM_Syori converts
         ' each one with CStr, CInt, CLng or CDec, which do not accept DBNull.
         strSQL = strSQL & "  NVL(A.KYAKU     ,' ') AS KYAKU   " & vbCrLf                 '顧客
         strSQL = strSQL & " ,NVL(B.NM        ,' ') AS KYAKUNM " & vbCrLf                 '顧客名
@@ -904,7 +904,7 @@ Public Class mFrmOKM0309
             Case 1
                 'データーセット
                 For i = 0 To Datatable.Rows.Count - 1
-                    Call Suburtzm_Syori(intType, Datatable.Rows(i))
+                    Call SubJUTZM_Syori(intType, Datatable.Rows(i))
                 Next i
             Case Else
                 Exit Select
@@ -913,7 +913,7 @@ Public Class mFrmOKM0309
         Return blnRtn
     End Function
 
-    Private Sub Suburtzm_Syori(ByVal intType As Integer, ByVal dRow As DataRow)
+    Private Sub SubJUTZM_Syori(ByVal intType As Integer, ByVal dRow As DataRow)
         Dim dr As DataRow
 
         ' NewRow uses gdtbMain's schema, so the names and types here must match
@@ -1373,9 +1373,9 @@ Public Class mFrmOKM0309
                     Case 103
                         ' The flag makes Sub仕入先自由選択 run at most once in this form's life, on the
                         ' first focus of field 103.
-                        If mblnBumonFree_Get = False Then
+                        If mblnSiireFree_Get = False Then
                             .Sub仕入先自由選択()
-                            mblnBumonFree_Get = True
+                            mblnSiireFree_Get = True
                         End If
                 End Select
 
