@@ -40,7 +40,7 @@ Namespace Frmプリント範囲
         End Structure
 
         Public Structure Command項目
-            Dim mstrConnand As String
+            Dim mstrCommand As String
         End Structure
 
         Public Event Frmプリント範囲_ShownGo()
